@@ -184,7 +184,7 @@ Public Class CatchShop
 
     Private Shared _ReVisitedCount As Long = ConfigurationManager.AppSettings("ReVisitedCount").ToString
     Private _index As Integer = -1
-    Sub [Catch]()
+    Sub Run()
         Dim shopCon As New ShopDB
         Dim sw As New Stopwatch
         sw.Start()

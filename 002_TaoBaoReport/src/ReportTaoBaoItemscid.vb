@@ -14,7 +14,7 @@ Public Class ReportTaoBaoItemscid
     Private kc As Integer = 100
     Private _tls As ToolStrip
     Private _pros As List(Of ItemProperty)
-    Public Property Pros() As System.Collections.Generic.List(Of TaoBaoCommon.ItemProperty) Implements TaoBaoCommon.IReport.Pros
+    Public Property Pros() As System.Collections.Generic.List(Of TaoBaoCommon.ItemProperty) Implements IReport.Pros
         Get
             Return _pros
         End Get
@@ -23,7 +23,7 @@ Public Class ReportTaoBaoItemscid
         End Set
     End Property
 
-    Public Sub ShowData(ByVal conn As System.Data.OleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView, ByVal tls As System.Windows.Forms.ToolStrip) Implements TaoBaoCommon.IReport.ShowData
+    Public Sub ShowData(ByVal conn As System.Data.OleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView, ByVal tls As System.Windows.Forms.ToolStrip) Implements IReport.ShowData
         Dim cmd As New OleDb.OleDbCommand
 
         Dim da As New OleDb.OleDbDataAdapter
@@ -74,7 +74,7 @@ Public Class ReportTaoBaoItemscid
         AddHandler _tlsbcopy.Click, AddressOf copydata_Click
 
     End Sub
-    Public Sub ClearData() Implements TaoBaoCommon.IReport.ClearData
+    Public Sub ClearData() Implements IReport.ClearData
         RemoveHandler _tlsbviewdata.Click, AddressOf viewdata_Click
         _tls.Items.Remove(_tlsbviewdata)
         RemoveHandler _tlsbcopy.Click, AddressOf copydata_Click

@@ -13,7 +13,7 @@ Public Class ReportTradeDateTime
     Private _tlsbimportexcel As ToolStripButton
     Private _tls As ToolStrip
     Private _pros As List(Of ItemProperty)
-    Public Property Pros() As System.Collections.Generic.List(Of TaoBaoCommon.ItemProperty) Implements TaoBaoCommon.IReport.Pros
+    Public Property Pros() As System.Collections.Generic.List(Of TaoBaoCommon.ItemProperty) Implements IReport.Pros
         Get
             Return _pros
         End Get
@@ -21,7 +21,7 @@ Public Class ReportTradeDateTime
             _pros = value
         End Set
     End Property
-    Public Sub ShowData(ByVal conn As System.Data.OleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView, ByVal tls As System.Windows.Forms.ToolStrip) Implements TaoBaoCommon.IReport.ShowData
+    Public Sub ShowData(ByVal conn As System.Data.OleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView, ByVal tls As System.Windows.Forms.ToolStrip) Implements IReport.ShowData
         Dim cmd As New OleDb.OleDbCommand
         Dim da As New OleDb.OleDbDataAdapter
         Dim ds As New DataSet
@@ -79,7 +79,7 @@ Public Class ReportTradeDateTime
             cm.Show(_dgv, e.Location)
         End If
     End Sub
-    Public Sub ClearData() Implements TaoBaoCommon.IReport.ClearData
+    Public Sub ClearData() Implements IReport.ClearData
         RemoveHandler _tlsbcopy.Click, AddressOf copydata_Click
         _tls.Items.Remove(_tlsbcopy)
         RemoveHandler _tlsbimportexcel.Click, AddressOf importdata_Click

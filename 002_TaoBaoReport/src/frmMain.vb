@@ -85,6 +85,7 @@ Public Class frmMain
             tvreports.Nodes.Add("每月销售数据").Tag = 2
             tvreports.Nodes.Add("每日销售数据").Tag = 3
             tvreports.Nodes.Add("所有宝贝数据").Tag = 4
+            tvreports.Nodes.Add("宝贝展现周期").Tag = 5
             tvreports.Nodes.Add("宝贝成交时间(小时)").Tag = 6
             tvreports.Nodes.Add("宝贝成交星期").Tag = 7
             tvreports.Nodes.Add("买家忠诚度").Tag = 8
@@ -164,6 +165,8 @@ Public Class frmMain
         Dim strpath As String
 
         strfiles = Directory.GetDirectories(node.Tag)
+        ' Paths listed with "/" (Mono) are kept with "\" like every other path of the program.
+        strfiles = Array.ConvertAll(strfiles, Function(f) f.Replace("/", "\"))
         For i = 0 To strfiles.Length - 1
             strpath = strfiles(i).Substring(strfiles(i).LastIndexOf("\") + 1)
             If strpath <> "temp" Then
@@ -176,6 +179,7 @@ Public Class frmMain
             End If
         Next
         strfiles = Directory.GetFiles(node.Tag)
+        strfiles = Array.ConvertAll(strfiles, Function(f) f.Replace("/", "\"))
         For i = 0 To strfiles.Length - 1
 
             If strfiles(i).Substring(strfiles(i).Length - 4) = ".yyy" Then

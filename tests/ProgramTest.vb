@@ -1,0 +1,23 @@
+''' <summary>
+''' The test host runs from the SDK's folder, so the program's paths that hang on the exe's folder
+''' are pointed at the tests' output folder, which holds the same files.
+''' </summary>
+Public MustInherit Class ProgramTest
+    Protected Shared ReadOnly BinDir As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c)
+    Protected Shared ReadOnly ShopsDir As String = BinDir & "\店铺数据"
+
+    Protected Sub New()
+        ShopDBManage._DBPath = ShopsDir
+        CatchShop._DBPath = ShopsDir
+        Dim folderOf = Function(t As Type, name As String) t.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        folderOf(GetType(LogManage), "strpath").SetValue(Nothing, BinDir & "\下载日记")
+        folderOf(GetType(catmanage), "_DBPath").SetValue(Nothing, BinDir & "\cats.mdb")
+    End Sub
+
+    ''' <summary>A new shop file made the way the program makes one, in a fresh folder.</summary>
+    Protected Function NewShop(ByVal nick As String, Optional ByVal url As String = "http://shop1.taobao.com/") As String
+        Dim folder = ShopsDir & "\t" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        IO.Directory.CreateDirectory(folder)
+        Return ShopDBManage.CreateShop(folder, nick, url)
+    End Function
+End Class
