@@ -14,6 +14,23 @@ Public MustInherit Class ProgramTest
         folderOf(GetType(catmanage), "_DBPath").SetValue(Nothing, BinDir & "\cats.mdb")
     End Sub
 
+    ''' <summary>Answers the next file dialog the program opens with this file name (Nothing: cancels it).</summary>
+    Protected Shared Sub AnswerFileDialog(ByVal fileName As String)
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) TypeOf f.AcceptButton Is Button AndAlso f.Controls.OfType(Of ComboBox).Any())
+                               If dlg Is Nothing Then Return
+                               t.Stop()
+                               If fileName Is Nothing Then
+                                   dlg.Close()
+                               Else
+                                   dlg.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = fileName
+                                   CType(dlg.AcceptButton, Button).PerformClick()
+                               End If
+                           End Sub
+        t.Start()
+    End Sub
+
     ''' <summary>A new shop file made the way the program makes one, in a fresh folder.</summary>
     Protected Function NewShop(ByVal nick As String, Optional ByVal url As String = "http://shop1.taobao.com/") As String
         Dim folder = ShopsDir & "\t" & Guid.NewGuid().ToString("N").Substring(0, 8)
