@@ -16,6 +16,7 @@ if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:77
   sleep 1
 fi
-export PATH="$top/stubs/bin:$PATH" MONO_IOMAP=all
+# Mono WinForms crashes on keyboard input through an X input method that Xvfb lacks.
+export PATH="$top/stubs/bin:$PATH" MONO_IOMAP=all MONO_WINFORMS_XIM_STYLE=disabled
 cd "$top/002_TaoBaoReport/src/bin/Debug"
 exec mono TaoBaoReport.exe "$@"

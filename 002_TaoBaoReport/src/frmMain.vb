@@ -791,6 +791,7 @@ Public Class frmMain
             End If
         Else
             _Stop = False
+            CatchShop._StopDownload = False
             MsgBox("停止下载成功！", , "提示")
         End If
     End Sub
