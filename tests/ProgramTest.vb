@@ -1,3 +1,5 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' The test host runs from the SDK's folder, so the program's paths that hang on the exe's folder
 ''' are pointed at the tests' output folder, which holds the same files.

@@ -10,7 +10,7 @@ Public MustInherit Class WebTest
     Protected ReadOnly DataFile As String = IO.Path.GetTempFileName()
 
     Protected Sub New(ByVal data As String)
-        IO.File.WriteAllText(DataFile, IO.File.ReadAllText(Site & "shops.txt").Replace("throttle|97", data))
+        IO.File.WriteAllText(DataFile, IO.File.ReadAllText(Site & "../../shops.txt").Replace("throttle|97", data))
         Dim port = 20000 + New Random().Next(20000)
         _server = Process.Start(New ProcessStartInfo("mono", """" & Site & "WebSite.exe"" """ & DataFile & """ " & port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         _server.StandardOutput.ReadLine()

@@ -1,11 +1,14 @@
 ' Build step, not part of the program: usage Retarget <folder> <assembly file>...
 ' Every type reference in namespace System.Data.OleDb (System.Management) of the named assemblies
-' is pointed at the stand-in assembly OleDbStub (ManagementStub) in the same folder.
+' is pointed at the stand-in assembly OleDbStub (ManagementStub) in the same folder, and
+' System.Diagnostics.Process at ShellStub.Process in ShellStub (in the program only: the tests start
+' real processes).
 Imports Mono.Cecil
 
 Module Retarget
     Private ReadOnly Stubs As New Dictionary(Of String, String) From {
         {"System.Data.OleDb", "OleDbStub"}, {"System.Management", "ManagementStub"}}
+    Private ReadOnly Types As New Dictionary(Of String, String) From {{"System.Diagnostics.Process", "ShellStub"}}
 
     Function Main(ByVal args() As String) As Integer
         Dim resolver As New DefaultAssemblyResolver()
@@ -23,10 +26,15 @@ Module Retarget
                         outer = outer.DeclaringType
                         ns = outer.Namespace
                     End While
-                    If Not Stubs.ContainsKey(ns) OrElse outer.Scope.Name = Stubs(ns) Then Continue For
-                    Dim target = m.AssemblyReferences.FirstOrDefault(Function(r) r.Name = Stubs(ns))
+                    Dim stub As String = Nothing
+                    If name.EndsWith(".exe") AndAlso Types.TryGetValue(outer.FullName, stub) Then
+                        outer.Namespace = stub
+                    ElseIf Not Stubs.TryGetValue(ns, stub) OrElse outer.Scope.Name = stub Then
+                        Continue For
+                    End If
+                    Dim target = m.AssemblyReferences.FirstOrDefault(Function(r) r.Name = stub)
                     If target Is Nothing Then
-                        target = New AssemblyNameReference(Stubs(ns), New Version(1, 0, 0, 0))
+                        target = New AssemblyNameReference(stub, New Version(1, 0, 0, 0))
                         m.AssemblyReferences.Add(target)
                     End If
                     outer.Scope = target
