@@ -54,8 +54,8 @@ Public Class frmBatchAdd
         End Try
     End Sub
     ''' <summary>
-    ''' Page 1 always fetches the base address. Without a "-" in the base, pageindex * 40 is
-    ''' appended as "&amp;s=" (page 3 gives "&amp;s=120"). Otherwise the part between the last two
+    ''' Page 1 always fetches the base address. Without a "-" in the base, the offset of the page's
+    ''' first shop, (pageindex - 1) * 40, is appended as "&amp;s=" (page 3 gives "&amp;s=80"). Otherwise the part between the last two
     ''' dashes becomes "-pageSize-offset" before ".htm": with 20 shops per page, page 3 gives
     ''' "-20-40".
     ''' </summary>
@@ -67,7 +67,7 @@ Public Class frmBatchAdd
         If midnum >= 0 Then
             midnum2 = _SearchShopurl.LastIndexOf("-", midnum - 1)
         Else
-            searchpagenum = pageindex * 40
+            searchpagenum = (pageindex - 1) * 40
         End If
         Dim url As String
         If pageindex = 1 Then
