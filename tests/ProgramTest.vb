@@ -9,6 +9,9 @@ Public MustInherit Class ProgramTest
     Protected Shared ReadOnly ShopsDir As String = BinDir & "\店铺数据"
 
     Protected Sub New()
+        ' Tests run on pool threads, where Mono's test host now and then gives appSettings without
+        ' the keys of the config file until it is read again.
+        Configuration.ConfigurationManager.RefreshSection("appSettings")
         ShopDBManage._DBPath = ShopsDir
         CatchShop._DBPath = ShopsDir
         Dim folderOf = Function(t As Type, name As String) t.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)

@@ -1127,6 +1127,7 @@ Public Class frmMain
         Else
 
             strArr = Directory.GetFiles(path)
+            strArr = Array.ConvertAll(strArr, Function(f) f.Replace("/", "\"))
             If strArr IsNot Nothing Then
                 For i = 0 To strArr.Length - 1
                     If _shopdb.FilePath = strArr(i) Then
