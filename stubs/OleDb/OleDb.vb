@@ -285,9 +285,6 @@ Namespace System.Data.OleDb
                 Select Case args(0).ToString().ToLower()
                     Case "h" : Return d.Hour
                     Case "w" : Return CInt(d.DayOfWeek) + 1
-                    Case "d" : Return d.Day
-                    Case "m" : Return d.Month
-                    Case "yyyy" : Return d.Year
                 End Select
                 Return DBNull.Value
             End Function
@@ -314,7 +311,6 @@ Namespace System.Data.OleDb
                 Select Case args(0).ToString().ToLower()
                     Case "d" : Return CLng((b.Date - a.Date).TotalDays)
                     Case "s" : Return CLng(Math.Floor((b - a).TotalSeconds))
-                    Case "h" : Return CLng(Math.Floor((b - a).TotalHours))
                 End Select
                 Return DBNull.Value
             End Function
