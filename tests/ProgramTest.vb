@@ -8,10 +8,19 @@ Public MustInherit Class ProgramTest
     Protected Shared ReadOnly BinDir As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c)
     Protected Shared ReadOnly ShopsDir As String = BinDir & "\店铺数据"
 
+    Shared Sub New()
+        ' The tests run in an application domain of their own, and there Mono's System.Web, the first
+        ' time it is used (the shop search encodes with HttpUtility), puts its web configuration in
+        ' place of the config file, so appSettings come back empty. It is woken once here and the
+        ' file's configuration is put back, as the program has it in its own domain.
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+        Dim manager = GetType(Configuration.ConfigurationManager)
+        Dim fileConfig = manager.GetField("configSystem", flags).GetValue(Nothing)
+        Web.HttpUtility.UrlEncode("店", Text.Encoding.UTF8)
+        manager.GetMethod("ChangeConfigurationSystem", flags).Invoke(Nothing, {fileConfig})
+    End Sub
+
     Protected Sub New()
-        ' Tests run on pool threads, where Mono's test host now and then gives appSettings without
-        ' the keys of the config file until it is read again.
-        Configuration.ConfigurationManager.RefreshSection("appSettings")
         ShopDBManage._DBPath = ShopsDir
         CatchShop._DBPath = ShopsDir
         Dim folderOf = Function(t As Type, name As String) t.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)

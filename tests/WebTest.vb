@@ -1,5 +1,5 @@
 ''' <summary>
-''' Starts the shop website stand-in on its own port with a data file of the test's, and points the
+''' Starts the shop website stand-in on a free port with a data file of the test's, and points the
 ''' program's web requests at it as their proxy.
 ''' </summary>
 Public MustInherit Class WebTest
@@ -11,9 +11,8 @@ Public MustInherit Class WebTest
 
     Protected Sub New(ByVal data As String)
         IO.File.WriteAllText(DataFile, IO.File.ReadAllText(Site & "../../shops.txt").Replace("throttle|97", data))
-        Dim port = 20000 + New Random().Next(20000)
-        _server = Process.Start(New ProcessStartInfo("mono", """" & Site & "WebSite.exe"" """ & DataFile & """ " & port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        _server.StandardOutput.ReadLine()
+        _server = Process.Start(New ProcessStartInfo("mono", """" & Site & "WebSite.exe"" """ & DataFile & """ 0") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim port = _server.StandardOutput.ReadLine().Split(":"c, ","c)(1)
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & port)
     End Sub
 

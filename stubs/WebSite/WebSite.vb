@@ -3,7 +3,7 @@
 ' program and in the shop files stay as they are. Every page is computed from the data file
 ' (shops.txt): shop pages, item lists by category and page, item pages, view counters, trade pages
 ' (newest first, paged) and shop-search pages; item and trade times are relative to today.
-' Usage: WebSite.exe [data file] [port]
+' Usage: WebSite.exe [data file] [port] (port 0: a free one, named in the first line written)
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
@@ -43,7 +43,7 @@ Module WebSite
         Dim port = If(args.Length > 1, CInt(args(1)), 8899)
         Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()
-        Console.WriteLine("shop website stand-in on 127.0.0.1:" & port & ", data " & DataPath)
+        Console.WriteLine("shop website stand-in on 127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port & ", data " & DataPath)
         Do
             Dim client = listener.AcceptTcpClient()
             Threading.ThreadPool.QueueUserWorkItem(Sub() Serve(client))
