@@ -102,7 +102,7 @@ Module WebSite
                     page = "<html><body>404</body></html>"
                 End If
                 body = If(contentType.Contains("utf-8"), Encoding.UTF8, Encoding.GetEncoding("gb2312")).GetBytes(page)
-                Dim header = Encoding.ASCII.GetBytes("HTTP/1.1 " & status & vbCrLf & "Content-Type: " & contentType & vbCrLf & "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+                Dim header = Encoding.ASCII.GetBytes("HTTP/1.1 " & status & vbCrLf & "Content-Type: " & contentType & vbCrLf & "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & "Proxy-Connection: close" & vbCrLf & vbCrLf)
                 stream.Write(header, 0, header.Length)
                 stream.Write(body, 0, body.Length)
             Catch ex As Exception
