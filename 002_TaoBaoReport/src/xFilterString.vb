@@ -159,17 +159,17 @@ Public Class Search
 End Class
 
 ''' <summary>
-''' Selected is a string defaulting to "True", not a Boolean. ShopType stays eCommon unless the mall
+''' Selected is a Boolean defaulting to True (the grid's tick column binds it). ShopType stays eCommon unless the mall
 ''' marker is found.
 ''' </summary>
 Public Class SearchTaoBaoShop
-    Private _Selected As String = "True"
+    Private _Selected As Boolean = True
 
-    Public Property Selected() As String
+    Public Property Selected() As Boolean
         Get
             Return Me._Selected
         End Get
-        Set(ByVal value As String)
+        Set(ByVal value As Boolean)
             Me._Selected = value
         End Set
     End Property
