@@ -1197,8 +1197,13 @@ Public Class frmMain
     End Sub
 
     Private Sub NotifyIcon1_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NotifyIcon1.MouseDoubleClick
-        Me.Show()
+        ' The state goes back to normal before the window is shown: under Mono a window that is not
+        ' mapped yet reads as minimized, and frmMain_SizeChanged would hide it again while showing.
         Me.WindowState = FormWindowState.Normal
+        Do While Me.WindowState = FormWindowState.Minimized
+            Application.DoEvents()
+        Loop
+        Me.Show()
     End Sub
 
     Private Sub frmMain_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
