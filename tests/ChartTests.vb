@@ -22,6 +22,11 @@ Public Class ChartTests
         Assert.Equal(20, s.Categories.Length)
         Assert.Equal("26年11月30日", s.Categories(0))
         Assert.Equal(Rows(Grid).Take(20).Select(Function(r) CDbl(r(3))).ToArray(), s.Values)
+        ' With two value columns, each gets its own series.
+        Dim two As New AxChartSpace
+        DrawChart.Draw(two, Grid, ChartChartTypeEnum.chChartTypeLineMarkers, 0, 20, 3, 2)
+        Assert.Equal("成交额", two.Charts(0).SeriesCollection(0).Name)
+        Assert.Equal(Rows(Grid).Take(20).Select(Function(r) CDbl(r(2))).ToArray(), two.Charts(0).SeriesCollection(1).Values)
     End Sub
 
     <Fact>

@@ -12,7 +12,7 @@ Public Class ExportTests
         dgv.Columns.Add("url", "url")
         dgv.Columns(1).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         dgv.Columns(2).Visible = False
-        dgv.Rows.Add("红裙", "31.5", "http://hidden")
+        dgv.Rows.Add("红裙 & <新>", "31.5", "http://hidden")
         Dim file = IO.Path.Combine(BinDir, Guid.NewGuid().ToString("N") & ".xls")
         AnswerFileDialog(file)
         ImportExcel.ImportData("一个很长的报表名称超过十个字", dgv)
@@ -21,7 +21,7 @@ Public Class ExportTests
         Assert.Equal("一个很长的报表名称超", xml.Root.Element(ss + "Worksheet").Attribute(ss + "Name").Value)
         Dim cells = xml.Descendants(ss + "Row").Select(Function(r) r.Elements(ss + "Cell").Select(Function(c) c.Attribute(ss + "StyleID").Value & ":" & c.Value).ToArray()).ToList()
         Assert.Equal({"s25:宝贝名称", "s25:成交额"}, cells(0))
-        Assert.Equal({"s26:红裙", "s27:31.5"}, cells(1))
+        Assert.Equal({"s26:红裙 & <新>", "s27:31.5"}, cells(1))
         host.Close()
     End Sub
 End Class

@@ -48,6 +48,10 @@ Public Class ShopDbTests
         Assert.Throws(Of OleDbException)(Function() Count("select count(define1) from tblTaoBaoTrade"))
         Assert.Equal({"尺码", "材质"}, PropertyManage.GetPropertys(Db.Conn).Select(Function(p) p.name).ToArray())
         Assert.Equal("define1", PropertyManage.InsertItemProperty(Db.Conn, "款式"))
+        ' Any other failure, here a connection that is not open, is thrown instead of trying on.
+        Dim closed As New OleDbConnection(Db.Conn.ConnectionString)
+        Dim adding = Task.Run(Function() PropertyManage.InsertItemProperty(closed, "产地"))
+        Assert.Throws(Of AggregateException)(Function() adding.Wait(10000))
     End Sub
 
     <Fact>

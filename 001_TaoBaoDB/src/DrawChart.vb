@@ -57,10 +57,10 @@ Public Class DrawChart
 
             name = dgv.Columns(value).Name
 
-            chChart.SeriesCollection(0).SetData(Owc11.ChartDimensionsEnum.chDimSeriesNames, -1, name)
+            chChart.SeriesCollection(pos).SetData(Owc11.ChartDimensionsEnum.chDimSeriesNames, -1, name)
 
             ' Set the category names
-            chChart.SeriesCollection(0).SetData(Owc11.ChartDimensionsEnum.chDimCategories, -1, strCategory)
+            chChart.SeriesCollection(pos).SetData(Owc11.ChartDimensionsEnum.chDimCategories, -1, strCategory)
 
             ' Set the series values
             strValue = ""
@@ -74,7 +74,7 @@ Public Class DrawChart
                 strValue = strValue.Substring(0, strValue.Length - 1)
             End If
 
-            chChart.SeriesCollection(0).SetData(Owc11.ChartDimensionsEnum.chDimValues, -1, strValue)
+            chChart.SeriesCollection(pos).SetData(Owc11.ChartDimensionsEnum.chDimValues, -1, strValue)
         Next pos
 
     End Sub

@@ -38,7 +38,7 @@ Public Class ImportExcel
                 sb.AppendLine("<Column ss:AutoFitWidth=""0"" ss:Width=""" & dg.Columns(i).Width & """/>")
                 If (dg.Columns(i).Visible) Then
                     ' Headers show the column Name, not its HeaderText, in style s25.
-                    colStr.AppendLine(" <Cell ss:StyleID=""s25""><Data ss:Type=""String"">" & dg.Columns(i).Name & "</Data></Cell>")
+                    colStr.AppendLine(" <Cell ss:StyleID=""s25""><Data ss:Type=""String"">" & Security.SecurityElement.Escape(dg.Columns(i).Name) & "</Data></Cell>")
                 End If
             Next
             colStr.AppendLine("</Row>")
@@ -53,9 +53,9 @@ Public Class ImportExcel
                         ' s27; all others, TopRight included, use s26.
                         If (dg.Columns(i).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight) Or _
                             (dg.Columns(i).DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight) Then
-                            sb.AppendLine("<Cell  ss:StyleID=""s27""><Data ss:Type=""String"">" & dg.Rows(j).Cells(i).Value & "</Data></Cell>")
+                            sb.AppendLine("<Cell  ss:StyleID=""s27""><Data ss:Type=""String"">" & Security.SecurityElement.Escape(dg.Rows(j).Cells(i).Value & "") & "</Data></Cell>")
                         Else
-                            sb.AppendLine("<Cell  ss:StyleID=""s26""><Data ss:Type=""String"">" & dg.Rows(j).Cells(i).Value & "</Data></Cell>")
+                            sb.AppendLine("<Cell  ss:StyleID=""s26""><Data ss:Type=""String"">" & Security.SecurityElement.Escape(dg.Rows(j).Cells(i).Value & "") & "</Data></Cell>")
                         End If
                     End If
                 Next
@@ -71,7 +71,7 @@ Public Class ImportExcel
 
     Private Shared Function GetWorkSheetHeader(ByVal name As String, ByVal rowcount As Integer, ByVal colCount As Integer) As String
         Dim sb As New StringBuilder()
-        sb.AppendLine("<Worksheet ss:Name=""" & name & """>")
+        sb.AppendLine("<Worksheet ss:Name=""" & Security.SecurityElement.Escape(name) & """>")
         ' The declared size must cover what is written: colCount + 1 columns and rowcount + 2 rows
         ' (header, data and one spare). For 5 columns and 20 rows this gives 6 and 22.
         sb.AppendLine("<Table ss:ExpandedColumnCount=""" & (colCount + 1) & """ ss:ExpandedRowCount=""" & (rowcount + 2) & """ x:FullColumns=""1""")

@@ -24,9 +24,10 @@ Public Class PropertyManage
     End Function
 
     ''' <summary>
-    ''' Tries define1, define2, ... until ALTER TABLE adds a varchar(30) column to tblTaoBaoTrade,
-    ''' and any failure moves on to the next number. With define1 and define2 present, define3 is
-    ''' added, recorded in tblitemproperty with its display name, and returned.
+    ''' Tries define1, define2, ... until ALTER TABLE adds a varchar(30) column to tblTaoBaoTrade;
+    ''' a number whose column already exists is skipped, and any other failure is thrown. With
+    ''' define1 and define2 present, define3 is added, recorded in tblitemproperty with its display
+    ''' name, and returned.
     ''' </summary>
     Public Shared Function InsertItemProperty(ByVal conn As OleDbConnection, ByVal name As String) As String
         Dim cmd As New OleDbCommand()
@@ -40,7 +41,15 @@ Public Class PropertyManage
                 fieldname = "define" & n
                 cmd.CommandText = "alter table tblTaoBaoTrade add  " & fieldname & "  varchar(30)"
                 cmd.ExecuteNonQuery()
-            Catch
+            Catch ex As Exception
+                ' Only a column that already exists moves on to the next number; any other
+                ' failure is passed on.
+                cmd.CommandText = "select " & fieldname & " from tblTaoBaoTrade where 1=0"
+                Try
+                    cmd.ExecuteReader().Close()
+                Catch
+                    Throw ex
+                End Try
                 Continue While
             End Try
             Exit While

@@ -74,25 +74,27 @@ Public Class ShopManage
         cmd.CommandText = "select * from tblShop"
 
         reader = cmd.ExecuteReader()
-        If (reader.Read()) Then
-            shop.nick = CStr(reader("nick"))
-            shop.url = CStr(reader("url"))
-            If (reader("ItemCount") & "" <> "") Then
-                shop.ItemCount = CInt(reader("ItemCount"))
+        Try
+            If (reader.Read()) Then
+                shop.nick = CStr(reader("nick"))
+                shop.url = CStr(reader("url"))
+                If (reader("ItemCount") & "" <> "") Then
+                    shop.ItemCount = CInt(reader("ItemCount"))
+                End If
+                If (reader("TotalPrice") & "" <> "") Then
+                    shop.TotalPrice = CDbl(reader("TotalPrice"))
+                End If
+                If (reader("TotalPrice1") & "" <> "") Then
+                    shop.TotalPrice1 = CDbl(reader("TotalPrice1"))
+                End If
+                shop.lastUpdate = CDate(reader("lastUpdate"))
+                shop.UpdateDate = CDate(reader("UpdateDate"))
+            Else
+                Throw New Exception("数据库格式不对！")
             End If
-            If (reader("TotalPrice") & "" <> "") Then
-                shop.TotalPrice = CDbl(reader("TotalPrice"))
-            End If
-            If (reader("TotalPrice1") & "" <> "") Then
-                shop.TotalPrice1 = CDbl(reader("TotalPrice1"))
-            End If
-            shop.lastUpdate = CDate(reader("lastUpdate"))
-            shop.UpdateDate = CDate(reader("UpdateDate"))
-        Else
-            Throw New Exception("数据库格式不对！")
-        End If
-
-        reader.Close()
+        Finally
+            reader.Close()
+        End Try
         cmd.Dispose()
 
         Return shop

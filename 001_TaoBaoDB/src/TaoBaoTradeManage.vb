@@ -9,7 +9,7 @@ Public Class TaoBaoTradeManage
     Public Shared Sub InsertTaobaoTrade(ByVal conn As OleDbConnection, ByVal itemid As Long, ByVal Trade As TaoBaoTrade, ByVal pros As List(Of ItemProperty))
         Try
             ' Threads sharing this connection insert one at a time. The Catch releases the lock on
-            ' failure and does not rethrow, so the caller sees no error.
+            ' failure and rethrows, so the caller sees the error.
             Monitor.Enter(conn)
             Dim sqlcmd As New OleDbCommand
             Dim ProsName As String = ""
@@ -40,6 +40,7 @@ Public Class TaoBaoTradeManage
             Monitor.Exit(conn)
         Catch ex As Exception
             Monitor.Exit(conn)
+            Throw
         End Try
     End Sub
 
