@@ -77,16 +77,45 @@ Public Class ReportTests
         Assert.Equal({"买家A", "3", "31.5", "2"}, rows(0))
     End Sub
 
+    ''' <summary>Clicks the last report's 详细成交记录 button on the current row and returns the rows of the window it opens.</summary>
+    Private Function Detail() As List(Of String())
+        Dim found As List(Of String()) = Nothing
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim frm = Application.OpenForms.OfType(Of frmReportSub).FirstOrDefault()
+                               If frm Is Nothing Then Return
+                               t.Stop()
+                               found = Rows(frm.dgv)
+                               frm.Close()
+                           End Sub
+        t.Start()
+        Try
+            Tools.Items.Cast(Of ToolStripItem).Last(Function(b) b.Text.StartsWith("详细成交记录")).PerformClick()
+        Finally
+            t.Stop()
+        End Try
+        Return found
+    End Function
+
     <Fact>
     Public Sub CategoryReportSumsPerCategory()
+        Call New OleDb.OleDbCommand("update tblTaoBaoItem set scid=null where itemid=1", Db.Conn).ExecuteNonQuery()
         Dim rows = Show(New ReportTaoBaoItemscid)
         Assert.Equal({"16", "裤子", "0", "2", "40"}, rows.Single(Function(r) r(0) = "16"))
         Assert.Equal("所有宝贝", rows.Single(Function(r) r(0) = "")(1))
+        ' An item saved before the category column existed has a null scid; its row lists every item.
+        Grid.CurrentCell = Grid.Rows(rows.FindIndex(Function(r) r(0) = "")).Cells(1)
+        Assert.Equal(2, Detail().Count)
     End Sub
 
     <Fact>
     Public Sub PropertyReportSumsPerValue()
         Dim rows = Show(New ReportProperty With {.fieldname = Pros(0).fieldname})
         Assert.Equal({{"红色", "3", "31.5"}, {"蓝色", "2", "40"}}.Cast(Of String).ToArray(), rows.SelectMany(Function(r) r).ToArray())
+        ' A property added after these trades were saved holds null in all of them; its one row lists them all.
+        Dim added = PropertyManage.InsertItemProperty(Db.Conn, "材质")
+        Pros.Add(New ItemProperty With {.fieldname = added, .name = "材质"})
+        Show(New ReportProperty With {.fieldname = added})
+        Assert.Equal(4, Detail().Count)
     End Sub
 End Class

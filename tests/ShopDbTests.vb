@@ -55,6 +55,17 @@ Public Class ShopDbTests
     End Sub
 
     <Fact>
+    Public Sub AFileWithSomeOfTheNewColumnsGetsTheOthersOnOpen()
+        Dim path = NewShop("half")
+        Dim conn As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & path)
+        conn.Open()
+        Call New OleDbCommand("alter table tblTaoBaoItem add Brand text(100)", conn).ExecuteNonQuery()
+        conn.Close()
+        Db.Open(path)
+        Assert.Equal(0, Count("select count(scid) + count(Huohao) + count(kcamount) + count(jh) from tblTaoBaoItem"))
+    End Sub
+
+    <Fact>
     Public Sub ShopTotalsAndThirtyDayCountsStopAtTheWindowEdge()
         AddItem(1, "红裙", 10)
         AddItem(2, "旧款", 5, "", Date.Today.AddDays(-2))

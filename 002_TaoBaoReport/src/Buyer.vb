@@ -130,7 +130,7 @@ Public Class Buyer
         End If
         Dim _frm As New frmReportSub
         ' "买家" must match the alias in the main query. CurrentRow is the focused row.
-        Dim itemname As String = _dgv.CurrentRow.Cells("买家").Value
+        Dim itemname As String = _dgv.CurrentRow.Cells("买家").Value & ""
         _frm.Text = itemname & "的所有成交记录"
 
         Dim SQLCommand As New OleDbCommand
@@ -173,6 +173,7 @@ Public Class Buyer
         _frm.dgv.Columns(5).Width = 100
         _frm.Width = 760
         _frm.ShowDialog()
+        _frm.Dispose()
     End Sub
 
 #End Region

@@ -69,7 +69,9 @@ TryAgain:
             Dim itemviewUrl As String = CatchData.CatchViewUrl(content)
             item.ViewCount = CatchViewCount(itemviewUrl)
 
-            TaoBaoDB.TaoBaoItemManage.UpdateTaobaoItemContent(conn, item)
+            SyncLock conn
+                TaoBaoDB.TaoBaoItemManage.UpdateTaobaoItemContent(conn, item)
+            End SyncLock
             Dim trageCount As Long = 0
             '抓取成交记录
 
@@ -106,7 +108,9 @@ TryAgain:
 
             Dim LastTradeDate As DateTime = New DateTime(1990, 1, 1)
             '获取最后一条成交记录的成交时间
-            LastTradeDate = TaoBaoTradeManage.GetLastTradeDate(conn, Me.itemid)
+            SyncLock conn
+                LastTradeDate = TaoBaoTradeManage.GetLastTradeDate(conn, Me.itemid)
+            End SyncLock
             Dim aUrl As New UrlAnalyse
             Dim trades As New List(Of TaoBaoTrade)
             aUrl.Analyse(Me.TradeUrl)
@@ -417,8 +421,11 @@ TryAgain:
             System.IO.File.Delete(dbPath)
             System.IO.File.Move(tempdPath, dbPath)
         Catch ex As Exception
-            System.IO.File.Delete(dbPath)
-            System.IO.File.Move(dBLangGuage, dbPath)
+            ' Without a backup copy to put back, the uncompacted database is kept as it is.
+            If System.IO.File.Exists(dBLangGuage) Then
+                System.IO.File.Delete(dbPath)
+                System.IO.File.Move(dBLangGuage, dbPath)
+            End If
         End Try
         System.IO.File.Delete(tempdPath)
         System.IO.File.Delete(dBLangGuage)
@@ -435,17 +442,20 @@ TryAgain:
             Next
 
 
-            If i < items.Count Then
-                '更新
-                TaoBaoDB.TaoBaoItemManage.UpdateTaobaoShortItem(conn, item)
-            Else
-                MaxItemid += 1
+            ' The worker threads share this connection, so each use of it holds its lock.
+            SyncLock conn
+                If i < items.Count Then
+                    '更新
+                    TaoBaoDB.TaoBaoItemManage.UpdateTaobaoShortItem(conn, item)
+                Else
+                    MaxItemid += 1
 
-                item.itemid = MaxItemid
-                '新
-                TaoBaoDB.TaoBaoItemManage.InsertTaobaoShortItem(conn, item)
-                items.Add(item)
-            End If
+                    item.itemid = MaxItemid
+                    '新
+                    TaoBaoDB.TaoBaoItemManage.InsertTaobaoShortItem(conn, item)
+                    items.Add(item)
+                End If
+            End SyncLock
 TryAgainCreateThread:
             If Me._ThreadCount > _Threads.Count Then
                 _index = _Threads.Count

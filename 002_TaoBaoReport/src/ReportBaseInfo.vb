@@ -174,6 +174,7 @@ Public Class ReportBaseInfo
         AddHandler _dgvsub.MouseClick, AddressOf Me.dgvsub_MouseClick
         AddHandler _dgvsub.DoubleClick, AddressOf dgvsub_DoubleClick
         frm.ShowDialog()
+        frm.Dispose()
         ' Once the dialog closes, the handlers are detached and _dgvsub is cleared, so the
         ' child-level handlers exit early from then on.
         RemoveHandler _dgvsub.MouseClick, AddressOf Me.dgvsub_MouseClick
@@ -284,6 +285,7 @@ Public Class ReportBaseInfo
         frm.dgv.Columns(5).Width = 100
         frm.Width = 760
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub viewTrade_Click(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -318,6 +320,7 @@ Public Class ReportBaseInfo
         frm.dgv.Columns(2).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         frm.dgv.Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         frm.ShowDialog()
+        frm.Dispose()
 
     End Sub
 

@@ -160,6 +160,7 @@ Public Class ReportBuyerCount
         AddHandler _dgvsub.MouseClick, AddressOf Me.dgvsub_MouseClick
         AddHandler _dgvsub.DoubleClick, AddressOf dgvsub_DoubleClick
         frm.ShowDialog()
+        frm.Dispose()
         RemoveHandler _dgvsub.MouseClick, AddressOf Me.dgvsub_MouseClick
         RemoveHandler _dgvsub.DoubleClick, AddressOf dgvsub_DoubleClick
 
@@ -250,6 +251,7 @@ Public Class ReportBuyerCount
         frm.dgv.Columns(5).Width = 100
         frm.Width = 760
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
 

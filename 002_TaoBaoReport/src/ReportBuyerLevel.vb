@@ -200,6 +200,7 @@ Public Class ReportBuyerLevel
         AddHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
         showrep.dgv.DataSource = ds.Tables(0)
         showrep.ShowDialog()
+        showrep.Dispose()
         RemoveHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
         _dgvsub = Nothing
 

@@ -186,5 +186,6 @@ Public Class ReportItemWeek
         _dgvsub.Columns(7).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         ' Modal, so _dgvsub stays on this dialog's grid until it closes.
         showrep.ShowDialog()
+        showrep.Dispose()
     End Sub
 End Class

@@ -185,6 +185,7 @@ Public Class ReportMonth
         AddHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
         AddHandler _dgvsub.DoubleClick, AddressOf dgvsub_DoubleClick
         frm.ShowDialog()
+        frm.Dispose()
         RemoveHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
         RemoveHandler _dgvsub.DoubleClick, AddressOf dgvsub_DoubleClick
         _dgvsub = Nothing
@@ -285,6 +286,7 @@ Public Class ReportMonth
         frm.dgv.Columns(5).Width = 100
         frm.Width = 760
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub viewTrade_Click(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -323,6 +325,7 @@ Public Class ReportMonth
         frm.dgv.Columns(2).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         frm.dgv.Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         frm.ShowDialog()
+        frm.Dispose()
 
     End Sub
 

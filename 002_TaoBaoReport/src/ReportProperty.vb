@@ -117,7 +117,9 @@ Public Class ReportProperty
         If _dgv.CurrentRow Is Nothing Then Exit Sub
 
         '得到所选择记录相应的属性值
-        Dim property_value As String = _dgv.CurrentRow.Cells(0).Value
+        Dim property_value As String = _dgv.CurrentRow.Cells(0).Value & ""
+        ' The group of trades saved before this property was added holds null, matched with "is null".
+        Dim condition As String = If(IsDBNull(_dgv.CurrentRow.Cells(0).Value), " is null", "=?")
 
         '建立命令对象
         Dim cmd As New OleDbCommand
@@ -139,8 +141,8 @@ Public Class ReportProperty
 
         ' The grouping column goes into the SQL text, while the selected value is sent as a
         ' positional ? parameter.
-        cmd.CommandText = "select b.title as 宝贝名称,a.buyernick as 买家,a.buyernickLevel as 信誉级别 ,a.price as 价格,a.amount as 数量,a.tradedate as 时间,b.url,b.itemid" & strproFields & " from (SELECT * FROM tblTaoBaoTrade where " & fieldname & "=?) as a ,tblTaoBaoItem as b where a.itemid=b.itemid order by a.tradedate"
-        cmd.Parameters.AddWithValue("@property_value", If(property_value, ""))
+        cmd.CommandText = "select b.title as 宝贝名称,a.buyernick as 买家,a.buyernickLevel as 信誉级别 ,a.price as 价格,a.amount as 数量,a.tradedate as 时间,b.url,b.itemid" & strproFields & " from (SELECT * FROM tblTaoBaoTrade where " & fieldname & condition & ") as a ,tblTaoBaoItem as b where a.itemid=b.itemid order by a.tradedate"
+        If condition = "=?" Then cmd.Parameters.AddWithValue("@property_value", If(property_value, ""))
         oda.SelectCommand = cmd
         oda.Fill(ds)
 
@@ -167,6 +169,7 @@ Public Class ReportProperty
         ' nothing. Its menu offers just the web page and the export.
         AddHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
         frm.ShowDialog()
+        frm.Dispose()
         RemoveHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
         _dgvsub = Nothing
     End Sub

@@ -256,6 +256,7 @@ Public Class ReportTaoBaoItemInfo : Implements IReport
         ' Execution waits here until the window closes, so the handler removal below runs only
         ' after that.
         frm.ShowDialog()
+        frm.Dispose()
 
 
         RemoveHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
@@ -274,7 +275,7 @@ Public Class ReportTaoBaoItemInfo : Implements IReport
         Dim da As New OleDbDataAdapter
         Dim ds As New DataSet
         cmd.Connection = _Conn
-        cmd.CommandText = "SELECT year(tradedate) as 年份,Month(tradedate) as 月份,count(*) as 成交次数,sum(amount) as 成交数量,round(sum(amount*price),2) as 成交额   from tblTaoBaoTrade where itemid=" & _itemid & " group by  year(tradedate)  , Month(tradedate) order by year(tradedate),Month(tradedate) desc"
+        cmd.CommandText = "SELECT year(tradedate) as 年份,Month(tradedate) as 月份,count(*) as 成交次数,sum(amount) as 成交数量,round(sum(amount*price),2) as 成交额   from tblTaoBaoTrade where itemid=" & _itemid & " group by  year(tradedate)  , Month(tradedate) order by year(tradedate) desc,Month(tradedate) desc"
         da.SelectCommand = cmd
         da.Fill(ds)
         Dim frm As New frmReportSub
@@ -289,6 +290,7 @@ Public Class ReportTaoBaoItemInfo : Implements IReport
         frm.dgv.Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         frm.dgv.Columns(4).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         frm.ShowDialog()
+        frm.Dispose()
 
 
         RemoveHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
@@ -314,7 +316,7 @@ Public Class ReportTaoBaoItemInfo : Implements IReport
             _find = frm.txtKey.Text.Trim
             If _find.Length > 0 Then
                 Dim _startindex As Integer
-                If frm.RBLocation1.Checked Then
+                If frm.RBLocation1.Checked AndAlso _dgv.CurrentRow IsNot Nothing Then
                     ' The forward scan begins just after the current row when RBLocation1 is
                     ' checked, otherwise at row 0.
                     _startindex = _dgv.CurrentRow.Index + 1
@@ -334,7 +336,8 @@ Public Class ReportTaoBaoItemInfo : Implements IReport
                         End If
                     Next
                 Else
-                    For i = _dgv.RowCount - 1 To 0 Step -1
+                    ' Backward from just before the current row, or from the last row.
+                    For i = If(_startindex > 0, _startindex - 2, _dgv.RowCount - 1) To 0 Step -1
                         If _dgv.Rows(i).Cells(2).Value.ToString.IndexOf(_find) >= 0 Then
                             _dgv.ClearSelection()
                             _dgv.Rows(i).Selected = True
@@ -433,6 +436,7 @@ Public Class ReportTaoBaoItemInfo : Implements IReport
         frm.dgv.Columns(2).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         frm.dgv.Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         frm.ShowDialog()
+        frm.Dispose()
         RemoveHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
         _dgvsub = Nothing
     End Sub

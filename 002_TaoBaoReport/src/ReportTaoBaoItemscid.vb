@@ -133,8 +133,8 @@ Public Class ReportTaoBaoItemscid
             Return
         End If
         ' Taken from the hidden raw column, because column 1 holds the display name after
-        ' ShowData.
-        Dim scid As String = _dgv.CurrentRow.Cells("scid").Value
+        ' ShowData. A null scid, shown as 所有宝贝, is read as empty.
+        Dim scid As String = _dgv.CurrentRow.Cells("scid").Value & ""
         Dim cmd As New OleDb.OleDbCommand
 
         Dim da As New OleDb.OleDbDataAdapter
@@ -226,6 +226,7 @@ Public Class ReportTaoBaoItemscid
         AddHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
 
         frm.ShowDialog()
+        frm.Dispose()
         RemoveHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
         _dgvsub = Nothing
 

@@ -35,7 +35,8 @@ Public Class ShopDB
         Me.Close()
         _FilePath = path
         If System.IO.File.Exists(_FilePath) = False Then
-            Throw New Exception(_FilePath + "文件不存在！")
+            _FilePath = ""
+            Throw New Exception(path + "文件不存在！")
         End If
         _blnOpen = True
         _conn = New OleDbConnection()
@@ -50,18 +51,27 @@ Public Class ShopDB
         ChecktblitemcategoryTable()
         Checktblitemproperty()
 
-        ' A failing ALTER, for example because the column already exists, ends this block and the
-        ' later ALTERs are not run, so their order matters.
+        ' Each ALTER has its own Try, so one that fails because its column already exists does
+        ' not keep the later columns from being added.
+        Dim cmd As New OleDbCommand
+        cmd.CommandType = CommandType.Text
+        cmd.Connection = _conn
         Try
-            Dim cmd As New OleDbCommand
-            cmd.CommandType = CommandType.Text
-            cmd.Connection = _conn
             cmd.CommandText = "alter table tblTaoBaoItem add Brand text(100)"
             cmd.ExecuteNonQuery()
+        Catch ex As Exception
+        End Try
+        Try
             cmd.CommandText = "alter table tblTaoBaoItem add  scid  varchar(30)"
             cmd.ExecuteNonQuery()
+        Catch ex As Exception
+        End Try
+        Try
             cmd.CommandText = "alter table tblTaoBaoItem add Huohao text(80)"
             cmd.ExecuteNonQuery()
+        Catch ex As Exception
+        End Try
+        Try
             cmd.CommandText = "alter table tblTaoBaoItem add  kcamount  integer, jh  integer"
             cmd.ExecuteNonQuery()
         Catch ex As Exception
@@ -137,6 +147,7 @@ Public Class ShopDB
             cmd.Dispose()
 
         Catch ex As Exception
+            Me.Close()
             Throw New Exception("店铺数据文件太旧,请联系开发人员,或者删除店铺,然后重新下载!")
         End Try
     End Sub

@@ -27,6 +27,10 @@ Public Class frmBatchAdd
                 cnt = cnt + 1
             End If
             cnt = cnt - 1
+            ' The previous search's page buttons are disposed, not only removed.
+            For Each old As Control In Panel1.Controls.Cast(Of Control).ToArray()
+                old.Dispose()
+            Next
             Panel1.Controls.Clear()
             For i = 0 To cnt
                 For j = 0 To 11
