@@ -20,14 +20,19 @@ Public Class ShopDbTests
         Assert.Equal(0, Count("select count(define1) + count(define2) from tblTaoBaoTrade"))
     End Sub
 
-    <Fact>
-    Public Sub AFileWithoutAVersionIsRejectedAsTooOld()
-        Dim path = NewShop("old")
+    ''' <summary>A new shop file with one statement run on it directly, before the program opens it.</summary>
+    Private Function NewShopAfter(ByVal nick As String, ByVal sql As String) As String
+        Dim path = NewShop(nick)
         Dim conn As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & path)
         conn.Open()
-        Dim cmd As New OleDbCommand("update tblShop set prover=null", conn)
-        cmd.ExecuteNonQuery()
+        Call New OleDbCommand(sql, conn).ExecuteNonQuery()
         conn.Close()
+        Return path
+    End Function
+
+    <Fact>
+    Public Sub AFileWithoutAVersionIsRejectedAsTooOld()
+        Dim path = NewShopAfter("old", "update tblShop set prover=null")
         Dim ex = Assert.Throws(Of Exception)(Sub() Call New ShopDB().Open(path))
         Assert.Contains("店铺数据文件太旧", ex.Message)
     End Sub
@@ -56,12 +61,7 @@ Public Class ShopDbTests
 
     <Fact>
     Public Sub AFileWithSomeOfTheNewColumnsGetsTheOthersOnOpen()
-        Dim path = NewShop("half")
-        Dim conn As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & path)
-        conn.Open()
-        Call New OleDbCommand("alter table tblTaoBaoItem add Brand text(100)", conn).ExecuteNonQuery()
-        conn.Close()
-        Db.Open(path)
+        Db.Open(NewShopAfter("half", "alter table tblTaoBaoItem add Brand text(100)"))
         Assert.Equal(0, Count("select count(scid) + count(Huohao) + count(kcamount) + count(jh) from tblTaoBaoItem"))
     End Sub
 

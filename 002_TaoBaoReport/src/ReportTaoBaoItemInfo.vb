@@ -337,7 +337,7 @@ Public Class ReportTaoBaoItemInfo : Implements IReport
                     Next
                 Else
                     ' Backward from just before the current row, or from the last row.
-                    For i = If(_startindex > 0, _startindex - 2, _dgv.RowCount - 1) To 0 Step -1
+                    For i = If(_startindex > 0, _dgv.CurrentRow.Index - 1, _dgv.RowCount - 1) To 0 Step -1
                         If _dgv.Rows(i).Cells(2).Value.ToString.IndexOf(_find) >= 0 Then
                             _dgv.ClearSelection()
                             _dgv.Rows(i).Selected = True

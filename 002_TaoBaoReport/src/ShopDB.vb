@@ -51,32 +51,22 @@ Public Class ShopDB
         ChecktblitemcategoryTable()
         Checktblitemproperty()
 
-        ' Each ALTER has its own Try, so one that fails because its column already exists does
+        ' Each ALTER is tried on its own, so one that fails because its column already exists does
         ' not keep the later columns from being added.
         Dim cmd As New OleDbCommand
         cmd.CommandType = CommandType.Text
         cmd.Connection = _conn
-        Try
-            cmd.CommandText = "alter table tblTaoBaoItem add Brand text(100)"
-            cmd.ExecuteNonQuery()
-        Catch ex As Exception
-        End Try
-        Try
-            cmd.CommandText = "alter table tblTaoBaoItem add  scid  varchar(30)"
-            cmd.ExecuteNonQuery()
-        Catch ex As Exception
-        End Try
-        Try
-            cmd.CommandText = "alter table tblTaoBaoItem add Huohao text(80)"
-            cmd.ExecuteNonQuery()
-        Catch ex As Exception
-        End Try
-        Try
-            cmd.CommandText = "alter table tblTaoBaoItem add  kcamount  integer, jh  integer"
-            cmd.ExecuteNonQuery()
-        Catch ex As Exception
+        For Each cmdtext As String In {"alter table tblTaoBaoItem add Brand text(100)", _
+                                       "alter table tblTaoBaoItem add  scid  varchar(30)", _
+                                       "alter table tblTaoBaoItem add Huohao text(80)", _
+                                       "alter table tblTaoBaoItem add  kcamount  integer, jh  integer"}
+            Try
+                cmd.CommandText = cmdtext
+                cmd.ExecuteNonQuery()
+            Catch ex As Exception
 
-        End Try
+            End Try
+        Next
     End Sub
     Public Sub Checktblitemproperty()
         Dim cmd As New OleDbCommand
