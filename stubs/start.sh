@@ -4,7 +4,7 @@
 # points its web requests at the website stand-in (http_proxy) and runs it under Mono.
 set -euo pipefail
 top="$(cd "$(dirname "$0")/.." && pwd)"
-dotnet build "$top/002_TaoBaoReport/src/TaoBaoReport.vbproj" -v q -nologo >/dev/null
+dotnet build "$top/TaoBaoReport/src/TaoBaoReport.vbproj" -v q -nologo >/dev/null
 dotnet build "$top/stubs/WebSite/WebSite.vbproj" -v q -nologo >/dev/null
 if ! (echo >/dev/tcp/127.0.0.1/8899) 2>/dev/null; then
   (cd "$top/stubs/WebSite/bin/Debug" && nohup mono WebSite.exe shops.txt 8899 >/dev/null 2>&1 &)
@@ -18,5 +18,5 @@ if [ -z "${DISPLAY:-}" ]; then
 fi
 # Mono WinForms crashes on keyboard input through an X input method that Xvfb lacks.
 export PATH="$top/stubs/bin:$PATH" MONO_IOMAP=all MONO_WINFORMS_XIM_STYLE=disabled
-cd "$top/002_TaoBaoReport/src/bin/Debug"
+cd "$top/TaoBaoReport/src/bin/Debug"
 exec mono TaoBaoReport.exe "$@"
