@@ -222,7 +222,7 @@ Public Class CatchShop
                 shopCon.Open(dbname)
                 '''''''''''''''''''''''''''''''2.1获取店铺所有需要抓取的宝贝''''''''''''''''''''''''''''''''''''''''''
                 '''''''''''''''''''''''''''''''''3 抓取所有属性''''''''''''''''''''''''''''''''''''
-                Dim curShopUrl As TaobaoShop = TaoBaoDB.ShopManage.GetShop(shopCon.Conn)
+                Dim shop As TaobaoShop = TaoBaoDB.ShopManage.GetShop(shopCon.Conn)
                 _Lgms(0).AppendLog(_fname & " 获取店铺所有公共属性．．．")
                 pros = TaoBaoDB.PropertyManage.GetPropertys(shopCon.Conn)
                 '''''''''''''''''''''''''''''''''4. 抓取所有的宝贝信息'''''''''''''''''''''''''
@@ -235,7 +235,7 @@ Public Class CatchShop
                     MaxItemid = TaoBaoItemManage.GetMaxItemid(shopCon.Conn)
                 End If
                 _Lgms(0).AppendLog(_fname & "  店铺的基本信息正在更新．．．")
-                CatchShopExt(shopCon.Conn, curShopUrl)
+                CatchShopExt(shopCon.Conn, shop)
                 Dim cates As List(Of ItemCategory) = ItemCategoryManage.GetItemCateorys(shopCon.Conn)
                 If CatchShop._blnPower = False Then
                     cates.Clear()
@@ -252,7 +252,7 @@ Public Class CatchShop
                     _Lgms(0).AppendLog(cates(i).sname & "数据开始下载．．．")
 
                     Do
-                        Dim cururl As String = curShopUrl.url & "?search=y&price1=&price2=&pageNum=" & pagecount & "&scid=" & cates(i).scid & "&keyword=&orderType=_time&viewType=&isNew=&ends="
+                        Dim cururl As String = shop.url & "?search=y&price1=&price2=&pageNum=" & pagecount & "&scid=" & cates(i).scid & "&keyword=&orderType=_time&viewType=&isNew=&ends="
                         content = ""
                         Dim curindex As Integer = 0
                         Dim revisited As Integer
@@ -410,9 +410,9 @@ TryAgain:
         Dim tempdPath As String = Left(dbPath, InStrRev(dbPath, "\"))
 
         tempdPath = tempdPath & "temp.yyy"
-        Dim dBLangGuage As String = tempdPath & "temp1.yyy"
+        Dim backupPath As String = tempdPath & "temp1.yyy"
         System.IO.File.Delete(tempdPath)
-        System.IO.File.Delete(dBLangGuage)
+        System.IO.File.Delete(backupPath)
 
         Dim ofs As Object
         Try
@@ -422,13 +422,13 @@ TryAgain:
             System.IO.File.Move(tempdPath, dbPath)
         Catch ex As Exception
             ' Without a backup copy to put back, the uncompacted database is kept as it is.
-            If System.IO.File.Exists(dBLangGuage) Then
+            If System.IO.File.Exists(backupPath) Then
                 System.IO.File.Delete(dbPath)
-                System.IO.File.Move(dBLangGuage, dbPath)
+                System.IO.File.Move(backupPath, dbPath)
             End If
         End Try
         System.IO.File.Delete(tempdPath)
-        System.IO.File.Delete(dBLangGuage)
+        System.IO.File.Delete(backupPath)
     End Sub
     Private Sub UpdateShortItem(ByVal conn As System.Data.OleDb.OleDbConnection, ByVal items As List(Of TaoBaoItem), ByVal item As TaoBaoItem, ByRef MaxItemid As Long, ByVal pros As List(Of ItemProperty))
         Try

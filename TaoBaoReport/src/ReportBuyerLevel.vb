@@ -32,13 +32,13 @@ Public Class ReportBuyerLevel
     Public Sub addlevel(ByVal bs As List(Of buyernickLevel), ByVal level As String)
         Dim cnt As Int32 = 0
         For i = 0 To bs.Count - 1
-            If bs(i).d = level Then
+            If bs(i).level = level Then
                 cnt = bs(i).totalcount
                 Exit For
             End If
         Next
         If cnt > 0 Then
-            Dim idx As Int32 = _dgv.Rows.Add(level, level, cnt)
+            _dgv.Rows.Add(level, level, cnt)
         End If
     End Sub
     Public Sub ShowData(ByVal conn As System.Data.OleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView, ByVal tls As System.Windows.Forms.ToolStrip) Implements IReport.ShowData
@@ -62,7 +62,7 @@ Public Class ReportBuyerLevel
             Dim b As New buyernickLevel
             ' Appending "" turns a null level into an empty string. No addlevel call uses
             ' that, so such buyers are never listed.
-            b.d = drs("buyernickLevel") & ""
+            b.level = drs("buyernickLevel") & ""
             b.totalcount = CInt(drs("totalcount"))
             bs.Add(b)
         Loop
@@ -234,12 +234,12 @@ Public Class ReportBuyerLevel
     End Sub
 End Class
 ''' <summary>
-''' Holds one reputation level (d) and its distinct buyer count. Level text defaults to "".
+''' Holds one reputation level and its distinct buyer count. Level text defaults to "".
 ''' </summary>
 Public Class buyernickLevel
     Private _buyernickLevel As String = ""
     Private _totalcount As Int32
-    Public Property d() As String
+    Public Property level() As String
         Get
             Return _buyernickLevel
         End Get

@@ -53,9 +53,9 @@ Public Class ReportTaoBaoItemscid
             ' DBNull.ToString() gives "", so a null scid matches the catch-all. The comparison is
             ' lower-cased, so stored category scids must be lower-case to match. Unmatched rows
             ' keep the raw scid.
-            Dim channelstate As String = dgv.Rows(j).Cells(1).Value.ToString().ToLower()
+            Dim rowscid As String = dgv.Rows(j).Cells(1).Value.ToString().ToLower()
             For i As Integer = 0 To categrorys.Count - 1
-                If (channelstate = categrorys(i).scid) Then
+                If (rowscid = categrorys(i).scid) Then
                     dgv.Rows(j).Cells(1).Value = categrorys(i).sname
                     Exit For
                 End If
@@ -194,9 +194,9 @@ Public Class ReportTaoBaoItemscid
         cate.sname = "所有宝贝"
         categrorys.Add(cate)
         For j As Long = 0 To _dgvsub.RowCount - 1
-            Dim channelstate As String = _dgvsub.Rows(j).Cells(15).Value.ToString().ToLower()
+            Dim rowscid As String = _dgvsub.Rows(j).Cells(15).Value.ToString().ToLower()
             For i As Integer = 0 To categrorys.Count - 1
-                If (channelstate = categrorys(i).scid) Then
+                If (rowscid = categrorys(i).scid) Then
                     _dgvsub.Rows(j).Cells(15).Value = categrorys(i).sname
                     Exit For
                 End If
